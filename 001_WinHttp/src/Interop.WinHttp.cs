@@ -55,6 +55,15 @@ namespace WinHttp
         [MethodImpl(MethodImplOptions.InternalCall)]
         void Send([In][Optional][MarshalAs(UnmanagedType.Struct)] object Body);
         
+        [DispId(9)]
+        string ResponseText
+        {
+            [MethodImpl(MethodImplOptions.InternalCall)]
+            [DispId(9)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+        }
+        
         /// <summary>
         /// Timeout is optional. It is marshalled as a VARIANT, so it may be omitted.
         /// </summary>
@@ -533,6 +542,15 @@ namespace WinHttp
         [MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void Send([In][Optional][MarshalAs(UnmanagedType.Struct)] object Body);
         
+        [DispId(9)]
+        public virtual extern string ResponseText
+        {
+            [MethodImpl(MethodImplOptions.InternalCall)]
+            [DispId(9)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+        }
+        
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(15)]
         public virtual extern bool WaitForResponse([In][Optional][MarshalAs(UnmanagedType.Struct)] object Timeout);
@@ -552,5 +570,61 @@ namespace WinHttp
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(18)]
         public virtual extern void SetAutoLogonPolicy([In] WinHttpRequestAutoLogonPolicy AutoLogonPolicy);
+
+        public virtual extern event IWinHttpRequestEvents_OnResponseStartEventHandler OnResponseStart;
+
+        public virtual extern event IWinHttpRequestEvents_OnResponseDataAvailableEventHandler OnResponseDataAvailable;
+
+        public virtual extern event IWinHttpRequestEvents_OnResponseFinishedEventHandler OnResponseFinished;
+
+        public virtual extern event IWinHttpRequestEvents_OnErrorEventHandler OnError;
+    }
+
+    [CoClass(typeof(WinHttpRequestClass))]
+    [Guid("016FE2EC-B2C8-45F8-B23B-39E53A75396B")]
+    [ComImport]
+    public interface WinHttpRequest : IWinHttpRequest, IWinHttpRequestEvents_Event
+    {
+    }
+
+    [ComEventInterface(typeof(IWinHttpRequestEvents), typeof(IWinHttpRequestEvents_EventProvider))]
+    [TypeLibType((short) 16)]
+    [ComVisible(false)]
+    public interface IWinHttpRequestEvents_Event
+    {
+        event IWinHttpRequestEvents_OnResponseStartEventHandler OnResponseStart;
+
+        event IWinHttpRequestEvents_OnResponseDataAvailableEventHandler OnResponseDataAvailable;
+
+        event IWinHttpRequestEvents_OnResponseFinishedEventHandler OnResponseFinished;
+
+        event IWinHttpRequestEvents_OnErrorEventHandler OnError;
+    }
+
+    internal sealed partial class IWinHttpRequestEvents_EventProvider
+    {
+        event IWinHttpRequestEvents_OnResponseStartEventHandler IWinHttpRequestEvents_Event.OnResponseStart
+        {
+            add { this.add_OnResponseStart(value); }
+            remove { this.remove_OnResponseStart(value); }
+        }
+
+        event IWinHttpRequestEvents_OnResponseDataAvailableEventHandler IWinHttpRequestEvents_Event.OnResponseDataAvailable
+        {
+            add { this.add_OnResponseDataAvailable(value); }
+            remove { this.remove_OnResponseDataAvailable(value); }
+        }
+
+        event IWinHttpRequestEvents_OnResponseFinishedEventHandler IWinHttpRequestEvents_Event.OnResponseFinished
+        {
+            add { this.add_OnResponseFinished(value); }
+            remove { this.remove_OnResponseFinished(value); }
+        }
+
+        event IWinHttpRequestEvents_OnErrorEventHandler IWinHttpRequestEvents_Event.OnError
+        {
+            add { this.add_OnError(value); }
+            remove { this.remove_OnError(value); }
+        }
     }
 }
