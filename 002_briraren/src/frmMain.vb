@@ -135,6 +135,7 @@ Friend Class frmMain
             End If
         Next
         MyArr.Sort()
+        MyArr.Reverse()
         If MyArr.Count > 200 Then
             RateCutoff = MyArr.Item(200)
         Else
