@@ -23,6 +23,8 @@ Public Class Form1
         My.Settings.username = TextBox1.Text
         My.Settings.password = TextBox2.Text
         My.Settings.Save()
+        frmMain.TextBox1.Text = TextBox1.Text
+        frmMain.TextBox2.Text = TextBox2.Text
         frmMain.Show()
         Me.Close()
     End Sub

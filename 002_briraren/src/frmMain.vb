@@ -167,7 +167,12 @@ Friend Class frmMain
 
         Dim theURL As String
         theURL = "http://www.briraren.example/mymusic.php?user=" & System.Web.HttpUtility.UrlEncode(TextBox1.Text.Trim) & "&password=" & System.Web.HttpUtility.UrlEncode(TextBox2.Text.Trim)
-        System.Diagnostics.Process.Start(theURL)
+        Try
+            System.Diagnostics.Process.Start(theURL)
+        Catch ex As System.ComponentModel.Win32Exception
+            'no program is registered for the URL (Mono on Linux): hand it to the desktop's opener
+            System.Diagnostics.Process.Start("xdg-open", theURL)
+        End Try
 
         Dim c2 As frmMain
         c2 = My.Application.OpenForms("frmMain")
