@@ -26,7 +26,6 @@ namespace WinHttp.Tests
                 context.Response.ContentLength64 = bytes.Length;
                 context.Response.OutputStream.Write(bytes, 0, bytes.Length);
                 context.Response.Close();
-                listener.Stop();
             });
             return port;
         }

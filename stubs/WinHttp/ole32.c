@@ -1,9 +1,12 @@
 /* Stand-in for CoCreateInstance of Windows' ole32.dll, which Mono calls to create a [ComImport] class.
-   It loads WinHttpStub.dll from this library's own folder and hands creation to its Factory.Create. */
+   It loads WinHttpStub.dll from this library's own folder and hands creation to its Factory.Create.
+   WrapConnectionPoint gives the stand-in's connection point a native wrapper: Mono turns a pointer that it
+   made itself back into the managed object, but makes a COM object of a native one, as of a component's. */
 #define _GNU_SOURCE
 #include <dlfcn.h>
 #include <libgen.h>
 #include <stdio.h>
+#include <stdlib.h>
 #include <string.h>
 
 extern void *mono_domain_get(void);
@@ -37,4 +40,44 @@ int CoCreateInstance(const void *clsid, void *outer, unsigned ctx, const void *i
     }
     mono_threads_exit_gc_unsafe_region(cookie, &stackdata);
     return hr;
+}
+
+typedef struct { void **vtbl; void **inner; long refs; } Wrapper;
+typedef long (*Method)(void *, long, long, long);
+#define INNER(self, slot) ((Method) (*(void ***) (self)->inner)[slot])
+
+static const unsigned char IID_IUnknown[16] = { 0, 0, 0, 0, 0, 0, 0, 0, 0xC0, 0, 0, 0, 0, 0, 0, 0x46 };
+static const unsigned char IID_IConnectionPoint[16] = { 0x86, 0xB2, 0x96, 0xB1, 0xB4, 0xBA, 0x1A, 0x10, 0xB6, 0x9C, 0x00, 0xAA, 0x00, 0x34, 0x1D, 0x07 };
+
+static long QueryInterface(Wrapper *self, const void *iid, void **ppv)
+{
+    if (memcmp(iid, IID_IUnknown, 16) && memcmp(iid, IID_IConnectionPoint, 16))
+        return INNER(self, 0)(self->inner, (long) iid, (long) ppv, 0);
+    self->refs++;
+    *ppv = self;
+    return 0;
+}
+
+static long AddRef(Wrapper *self) { return ++self->refs; }
+
+/* The wrapper holds no reference on the inner object: its caller holds the component, which outlives it. */
+static long Release(Wrapper *self)
+{
+    long refs = --self->refs;
+    if (!refs)
+        free(self);
+    return refs;
+}
+
+#define FORWARD(slot) static long Forward##slot(Wrapper *self, long a, long b, long c) { return INNER(self, slot)(self->inner, a, b, c); }
+FORWARD(3) FORWARD(4) FORWARD(5) FORWARD(6) FORWARD(7)
+static void *ConnectionPointMethods[] = { QueryInterface, AddRef, Release, Forward3, Forward4, Forward5, Forward6, Forward7 };
+
+void *WrapConnectionPoint(void **inner)
+{
+    Wrapper *self = malloc(sizeof *self);
+    self->vtbl = ConnectionPointMethods;
+    self->inner = inner;
+    self->refs = 1;
+    return self;
 }
