@@ -2,8 +2,6 @@ namespace WinHttp.Tests
 {
     using System;
     using System.Collections.Generic;
-    using System.Net;
-    using System.Net.Sockets;
     using System.Text;
     using Xunit;
 
@@ -43,11 +41,7 @@ namespace WinHttp.Tests
         [Fact]
         public void AFailedRequestReachesOnError()
         {
-            TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
-            probe.Start();
-            int closed = ((IPEndPoint) probe.LocalEndpoint).Port;
-            probe.Stop();
-            this.request.Open("GET", "http://127.0.0.1:" + closed + "/");
+            this.request.Open("GET", "http://127.0.0.1:" + RequestTests.FreePort() + "/");
             Assert.ThrowsAny<Exception>(() => this.request.Send());
             Assert.Equal(new[] { "error True True" }, this.calls);
         }

@@ -9,12 +9,18 @@ namespace WinHttp.Tests
     public class RequestTests
     {
         // Answers one request on a free loopback port with the given body, and gives the port.
-        internal static int Answer(string body)
+        internal static int FreePort()
         {
             TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
             probe.Start();
             int port = ((IPEndPoint) probe.LocalEndpoint).Port;
             probe.Stop();
+            return port;
+        }
+
+        internal static int Answer(string body)
+        {
+            int port = FreePort();
             HttpListener listener = new HttpListener();
             listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
             listener.Start();
