@@ -138,8 +138,10 @@ Friend Class frmMain
         MyArr.Reverse()
         If MyArr.Count > 200 Then
             RateCutoff = MyArr.Item(200)
-        Else
+        ElseIf MyArr.Count > 0 Then
             RateCutoff = MyArr.Item(MyArr.Count - 1)
+        Else
+            RateCutoff = 1
         End If
 
         StringToSend = "id=" & System.Web.HttpUtility.UrlEncode(TextBox1.Text.Trim)

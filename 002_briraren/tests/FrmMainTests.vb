@@ -81,6 +81,12 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
+    Public Sub NoPlayedTrackPostsNoneAndHandsTheButtonBack()
+        Library(0, 0)
+        Assert.DoesNotContain("<li>", GetRecommendations("frank"))
+    End Sub
+
+    <Fact>
     Public Sub WrongPasswordOpensDialog1AndPostsNothing()
         Library(5)
         Fetch("http://briraren.example/auth.php?username=carol&password=pw&add=YES")
