@@ -67,7 +67,7 @@ Public Module Server
                             Next
                         End If
                         answer &= "</ol></body></html>" & vbLf
-                        context.Response.ContentType = "answer/html"
+                        context.Response.ContentType = "text/html"
                     End If
             End Select
         End SyncLock
