@@ -12,7 +12,7 @@ namespace WinHttp
     /// In a COM import interface the member order fixes the vtable slots. Members must not be
     /// reordered, inserted or removed, and each DispId must match the component.
     /// </summary>
-    [TypeLibType((System.Int16) 4288)]
+    [TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     [Guid("016FE2EC-B2C8-45F8-B23B-39E53A75396B")]
     [ComImport]
     public interface IWinHttpRequest
@@ -168,8 +168,8 @@ namespace WinHttp
     /// the helper must accept.
     /// </summary>
     [Guid("F97F4E15-B787-4212-80D1-D380CBBF982E")]
-    [TypeLibType((short)0x180)]
-    [InterfaceType((short)1)]
+    [TypeLibType(TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FOleAutomation)]
+    [InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
     [ComImport]
     public interface IWinHttpRequestEvents
     {
@@ -501,10 +501,10 @@ namespace WinHttp
     /// This is a coclass import, so constructing this class creates the COM object. The source
     /// interface list is null-separated and ends with a double null.
     /// </summary>
-    [ClassInterface((short) 0)]
+    [ClassInterface(ClassInterfaceType.None)]
     [ComSourceInterfaces("WinHttp.IWinHttpRequestEvents\0\0")]
     [Guid("2087C2F4-2CEF-4953-A8AB-66779B670495")]
-    [TypeLibType((short) 2)]
+    [TypeLibType(TypeLibTypeFlags.FCanCreate)]
     [ComImport]
     public class WinHttpRequestClass : IWinHttpRequest, WinHttpRequest, IWinHttpRequestEvents_Event
     {
@@ -588,7 +588,7 @@ namespace WinHttp
     }
 
     [ComEventInterface(typeof(IWinHttpRequestEvents), typeof(IWinHttpRequestEvents_EventProvider))]
-    [TypeLibType((short) 16)]
+    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ComVisible(false)]
     public interface IWinHttpRequestEvents_Event
     {
