@@ -157,10 +157,12 @@ namespace WinHttp
         SslErrorFlag_CertCNInvalid = 4096,
         SslErrorFlag_CertDateInvalid = 8192,
         /// <summary>
-        /// 13056 = 256 + 512 + 4096 + 8192, the OR of the four flags above. Keep it in step if a
-        /// flag is added or changed.
+        /// This is the OR of the four flags above, 13056.
         /// </summary>
-        SslErrorFlag_Ignore_All = 13056
+        SslErrorFlag_Ignore_All = SslErrorFlag_UnknownCA |
+                                  SslErrorFlag_CertWrongUsage |
+                                  SslErrorFlag_CertCNInvalid |
+                                  SslErrorFlag_CertDateInvalid
     }
 
     /// <summary>
