@@ -6,7 +6,6 @@ namespace WinHttp
     using System.Runtime.InteropServices;
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices.ComTypes;
-    using CT = System.Runtime.InteropServices.ComTypes;
 
     /// <summary>
     /// In a COM import interface the member order fixes the vtable slots. Members must not be
@@ -276,15 +275,12 @@ namespace WinHttp
         
         private void Init()
         {
-            CT.IConnectionPoint pCP = null;
-            System.Guid tmp_guid;
-            tmp_guid = new System.Guid(new byte[] {
-                0x15, 0x4E, 0x7F, 0xF9, 0x87, 0xB7, 0x12, 0x42, 0x80, 0xD1, 
-                0xD3, 0x80, 0xCB, 0xBF, 0x98, 0x2E });
+            IConnectionPoint pCP;
+            System.Guid eventsGuid = typeof(IWinHttpRequestEvents).GUID;
             // The GUID names the outgoing interface whose connection point the sinks are advised
             // on. If this call throws, m_ConnectionPoint stays null and the list is never created.
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref tmp_guid, out pCP);
-            this.m_ConnectionPoint = (CT.IConnectionPoint) pCP;
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref eventsGuid, out pCP);
+            this.m_ConnectionPoint = pCP;
             // A new list replaces any earlier one, so it must only be created when no sinks are
             // registered.
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
@@ -300,19 +296,18 @@ namespace WinHttp
                 // after the last remove has released it.
                 if (this.m_ConnectionPoint == null)
                     this.Init();
-                IWinHttpRequestEvents_SinkHelper key;
-                key = new IWinHttpRequestEvents_SinkHelper();
+                IWinHttpRequestEvents_SinkHelper eventSinkHelper = new IWinHttpRequestEvents_SinkHelper();
                 int pdwCookie = 0;
                 // Every handler gets its own sink and its own Advise cookie, even for the same
                 // event. The sink's other three delegates stay null, so their notifications are
                 // dropped by the null checks in the helper.
-                this.m_ConnectionPoint.Advise(key, out pdwCookie);
-                key.m_dwCookie = pdwCookie;
+                this.m_ConnectionPoint.Advise(eventSinkHelper, out pdwCookie);
+                eventSinkHelper.m_dwCookie = pdwCookie;
                 // The delegate is stored after Advise. A notification that arrives in between
                 // finds it null and is ignored. If Advise throws, nothing has been added to the
                 // list yet.
-                key.m_OnResponseStartDelegate = h;
-                this.m_aEventSinkHelpers.Add(key);
+                eventSinkHelper.m_OnResponseStartDelegate = h;
+                this.m_aEventSinkHelpers.Add(eventSinkHelper);
             }
         }
         
@@ -339,9 +334,9 @@ namespace WinHttp
                             // applies to the other three remove methods.
                             if (count <= 1)
                             {
-                                Marshal.ReleaseComObject((object) this.m_ConnectionPoint);
-                                this.m_ConnectionPoint = (CT.IConnectionPoint) null;
-                                this.m_aEventSinkHelpers = (System.Collections.ArrayList) null;
+                                Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                                this.m_ConnectionPoint = null;
+                                this.m_aEventSinkHelpers = null;
                                 break;
                             }
                             // Leaving the loop right after RemoveAt is what keeps the stale count
@@ -359,13 +354,12 @@ namespace WinHttp
             {
                 if (this.m_ConnectionPoint == null)
                     this.Init();
-                IWinHttpRequestEvents_SinkHelper key;
-                key = new IWinHttpRequestEvents_SinkHelper();
+                IWinHttpRequestEvents_SinkHelper eventSinkHelper = new IWinHttpRequestEvents_SinkHelper();
                 int pdwCookie = 0;
-                this.m_ConnectionPoint.Advise(key, out pdwCookie);
-                key.m_dwCookie = pdwCookie;
-                key.m_OnResponseDataAvailableDelegate = h;
-                this.m_aEventSinkHelpers.Add(key);
+                this.m_ConnectionPoint.Advise(eventSinkHelper, out pdwCookie);
+                eventSinkHelper.m_dwCookie = pdwCookie;
+                eventSinkHelper.m_OnResponseDataAvailableDelegate = h;
+                this.m_aEventSinkHelpers.Add(eventSinkHelper);
             }
         }
         
@@ -385,9 +379,9 @@ namespace WinHttp
                             this.m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
                             if (count <= 1)
                             {
-                                Marshal.ReleaseComObject((object) this.m_ConnectionPoint);
-                                this.m_ConnectionPoint = (CT.IConnectionPoint) null;
-                                this.m_aEventSinkHelpers = (System.Collections.ArrayList) null;
+                                Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                                this.m_ConnectionPoint = null;
+                                this.m_aEventSinkHelpers = null;
                                 break;
                             }
                             break;
@@ -403,13 +397,12 @@ namespace WinHttp
             {
                 if (this.m_ConnectionPoint == null)
                     this.Init();
-                IWinHttpRequestEvents_SinkHelper key;
-                key = new IWinHttpRequestEvents_SinkHelper();
+                IWinHttpRequestEvents_SinkHelper eventSinkHelper = new IWinHttpRequestEvents_SinkHelper();
                 int pdwCookie = 0;
-                this.m_ConnectionPoint.Advise(key, out pdwCookie);
-                key.m_dwCookie = pdwCookie;
-                key.m_OnResponseFinishedDelegate = h;
-                this.m_aEventSinkHelpers.Add(key);
+                this.m_ConnectionPoint.Advise(eventSinkHelper, out pdwCookie);
+                eventSinkHelper.m_dwCookie = pdwCookie;
+                eventSinkHelper.m_OnResponseFinishedDelegate = h;
+                this.m_aEventSinkHelpers.Add(eventSinkHelper);
             }
         }
         
@@ -429,9 +422,9 @@ namespace WinHttp
                             this.m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
                             if (count <= 1)
                             {
-                                Marshal.ReleaseComObject((object) this.m_ConnectionPoint);
-                                this.m_ConnectionPoint = (CT.IConnectionPoint) null;
-                                this.m_aEventSinkHelpers = (System.Collections.ArrayList) null;
+                                Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                                this.m_ConnectionPoint = null;
+                                this.m_aEventSinkHelpers = null;
                                 break;
                             }
                             break;
@@ -447,13 +440,12 @@ namespace WinHttp
             {
                 if (this.m_ConnectionPoint == null)
                     this.Init();
-                IWinHttpRequestEvents_SinkHelper key;
-                key = new IWinHttpRequestEvents_SinkHelper();
+                IWinHttpRequestEvents_SinkHelper eventSinkHelper = new IWinHttpRequestEvents_SinkHelper();
                 int pdwCookie = 0;
-                this.m_ConnectionPoint.Advise(key, out pdwCookie);
-                key.m_dwCookie = pdwCookie;
-                key.m_OnErrorDelegate = h;
-                this.m_aEventSinkHelpers.Add(key);
+                this.m_ConnectionPoint.Advise(eventSinkHelper, out pdwCookie);
+                eventSinkHelper.m_dwCookie = pdwCookie;
+                eventSinkHelper.m_OnErrorDelegate = h;
+                this.m_aEventSinkHelpers.Add(eventSinkHelper);
             }
         }
         
@@ -473,9 +465,9 @@ namespace WinHttp
                             this.m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
                             if (count <= 1)
                             {
-                                Marshal.ReleaseComObject((object) this.m_ConnectionPoint);
-                                this.m_ConnectionPoint = (CT.IConnectionPoint) null;
-                                this.m_aEventSinkHelpers = (System.Collections.ArrayList) null;
+                                Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                                this.m_ConnectionPoint = null;
+                                this.m_aEventSinkHelpers = null;
                                 break;
                             }
                             break;
@@ -495,7 +487,7 @@ namespace WinHttp
         public void Dispose()
         {
             typeof(object).GetMethod("Finalize", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(this, null);
-            GC.SuppressFinalize((object) this);
+            GC.SuppressFinalize(this);
         }
     }
     
