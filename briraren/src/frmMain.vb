@@ -159,12 +159,9 @@ Friend Class frmMain
         Next
 
 
-        Dim eURL As String
-        eURL = StringToSend
-
         Dim TestClient As New System.Net.WebClient
         TestClient.Headers.Add("Content-Type", "application/x-www-form-urlencoded")
-        Dim byteArray() As Byte = System.Text.Encoding.ASCII.GetBytes(eURL)
+        Dim byteArray() As Byte = System.Text.Encoding.ASCII.GetBytes(StringToSend)
         Dim arrayData() As Byte = TestClient.UploadData("http://briraren.example/post.php", "POST", byteArray)
 
         Dim theURL As String
