@@ -28,9 +28,9 @@ Friend Class frmMain
 
 
         If My.Settings.username.Trim.Equals("") Then
-            Dim test As New Form1
-            test.Show()
-            test.BringToFront()
+            Dim accountForm As New Form1
+            accountForm.Show()
+            accountForm.BringToFront()
             Me.SendToBack()
             Me.Visible = False
 
@@ -159,10 +159,10 @@ Friend Class frmMain
         Next
 
 
-        Dim TestClient As New System.Net.WebClient
-        TestClient.Headers.Add("Content-Type", "application/x-www-form-urlencoded")
+        Dim PostClient As New System.Net.WebClient
+        PostClient.Headers.Add("Content-Type", "application/x-www-form-urlencoded")
         Dim byteArray() As Byte = System.Text.Encoding.ASCII.GetBytes(StringToSend)
-        Dim arrayData() As Byte = TestClient.UploadData("http://briraren.example/post.php", "POST", byteArray)
+        Dim arrayData() As Byte = PostClient.UploadData("http://briraren.example/post.php", "POST", byteArray)
 
         Dim theURL As String
         theURL = "http://www.briraren.example/mymusic.php?user=" & System.Web.HttpUtility.UrlEncode(TextBox1.Text.Trim) & "&password=" & System.Web.HttpUtility.UrlEncode(TextBox2.Text.Trim)
@@ -173,9 +173,9 @@ Friend Class frmMain
             System.Diagnostics.Process.Start("xdg-open", theURL)
         End Try
 
-        Dim c2 As frmMain
-        c2 = My.Application.OpenForms("frmMain")
-        c2.Invoke(New UpdateTextHandler(AddressOf c2.UpdateTextMethod), "Get Music Recommendations")
+        Dim mainForm As frmMain
+        mainForm = My.Application.OpenForms("frmMain")
+        mainForm.Invoke(New UpdateTextHandler(AddressOf mainForm.UpdateTextMethod), "Get Music Recommendations")
     End Sub
     Public Shared Function StrToByteArray(ByVal str As String) As Byte()
         Dim encoding As New System.Text.ASCIIEncoding()
@@ -214,20 +214,20 @@ Friend Class frmMain
     End Sub
 
     Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim test As New Form1
-        test.Show()
-        test.TextBox1.Text = TextBox1.Text
-        test.TextBox2.Text = TextBox2.Text
-        test.TextBox4.Focus()
+        Dim accountForm As New Form1
+        accountForm.Show()
+        accountForm.TextBox1.Text = TextBox1.Text
+        accountForm.TextBox2.Text = TextBox2.Text
+        accountForm.TextBox4.Focus()
     End Sub
 
 
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-        Dim test As New Form1
-        test.Show()
-        test.TextBox1.Text = TextBox1.Text
-        test.TextBox2.Text = TextBox2.Text
-        test.TextBox4.Focus()
+        Dim accountForm As New Form1
+        accountForm.Show()
+        accountForm.TextBox1.Text = TextBox1.Text
+        accountForm.TextBox2.Text = TextBox2.Text
+        accountForm.TextBox4.Focus()
     End Sub
 
     Private Sub Label5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label5.Click
@@ -244,11 +244,11 @@ Friend Class frmMain
 
 
     Private Sub ToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
-        Dim test As New Form1
-        test.Show()
-        test.TextBox1.Text = TextBox1.Text
-        test.TextBox2.Text = TextBox2.Text
-        test.TextBox4.Focus()
+        Dim accountForm As New Form1
+        accountForm.Show()
+        accountForm.TextBox1.Text = TextBox1.Text
+        accountForm.TextBox2.Text = TextBox2.Text
+        accountForm.TextBox4.Focus()
 
     End Sub
 
